@@ -1,0 +1,74 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.btnWindow = New System.Windows.Forms.Button()
+        Me.btnFullScreen = New System.Windows.Forms.Button()
+        Me.btnConfig = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'btnWindow
+        '
+        Me.btnWindow.Location = New System.Drawing.Point(23, 33)
+        Me.btnWindow.Name = "btnWindow"
+        Me.btnWindow.Size = New System.Drawing.Size(75, 23)
+        Me.btnWindow.TabIndex = 0
+        Me.btnWindow.Text = "ウィンドウ"
+        Me.btnWindow.UseVisualStyleBackColor = True
+        '
+        'btnFullScreen
+        '
+        Me.btnFullScreen.Location = New System.Drawing.Point(23, 75)
+        Me.btnFullScreen.Name = "btnFullScreen"
+        Me.btnFullScreen.Size = New System.Drawing.Size(75, 23)
+        Me.btnFullScreen.TabIndex = 1
+        Me.btnFullScreen.Text = "フルスクリーン"
+        Me.btnFullScreen.UseVisualStyleBackColor = True
+        '
+        'btnConfig
+        '
+        Me.btnConfig.Location = New System.Drawing.Point(23, 118)
+        Me.btnConfig.Name = "btnConfig"
+        Me.btnConfig.Size = New System.Drawing.Size(75, 23)
+        Me.btnConfig.TabIndex = 2
+        Me.btnConfig.Text = "コンフィグ"
+        Me.btnConfig.UseVisualStyleBackColor = True
+        '
+        'Form1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(284, 161)
+        Me.Controls.Add(Me.btnConfig)
+        Me.Controls.Add(Me.btnFullScreen)
+        Me.Controls.Add(Me.btnWindow)
+        Me.Name = "Form1"
+        Me.Text = "スタートアップ"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents btnWindow As Button
+    Friend WithEvents btnFullScreen As Button
+    Friend WithEvents btnConfig As Button
+End Class

@@ -1,0 +1,45 @@
+Module KakiModule
+
+    Dim oKaki As Kaki
+
+    Sub CreateKaki()
+
+        Dim sx, sy As Integer
+
+        ' Leaves 32 pixels at the right and bottom, and starts y at 50, to stay in the field.
+        sx = ERnd(640 - 32)
+        sy = 50 + ERnd(480 - 50 - 32)
+
+        oKaki = New Kaki(sx, sy)
+
+    End Sub
+
+    Sub DrawKaki()
+
+        oKaki.Draw()
+
+    End Sub
+
+    Sub EraseKaki()
+
+        oKaki = Nothing
+
+    End Sub
+
+    Function KakiExists() As Boolean
+
+        If oKaki IsNot Nothing Then
+            Return True
+        Else
+            Return False
+        End If
+
+    End Function
+
+    Function KakiObj() As Kaki
+
+        Return oKaki
+
+    End Function
+
+End Module

@@ -94,49 +94,49 @@ Module modEasyDxlib
 
         Select Case inKey
             Case DX.PAD_INPUT_UP, DX.KEY_INPUT_UP
-                If (vJstic & DX.PAD_INPUT_UP) = 0 Then
+                If (vJstic And DX.PAD_INPUT_UP) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_DOWN, DX.KEY_INPUT_DOWN
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_DOWN) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_LEFT, DX.KEY_INPUT_LEFT
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_LEFT) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_RIGHT, DX.KEY_INPUT_RIGHT
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_RIGHT) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_1, DX.KEY_INPUT_Z
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_1) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_2, DX.KEY_INPUT_X
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_2) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_3, DX.KEY_INPUT_C
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_3) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
                 End If
             Case DX.PAD_INPUT_10, DX.KEY_INPUT_SPACE
-                If (vJstic And 0) <> 0 Then
+                If (vJstic And DX.PAD_INPUT_10) = 0 Then
                     EStick2 = 0
                 Else
                     EStick2 = 1
@@ -195,7 +195,7 @@ Module modEasyDxlib
     ''' Converts degrees to radians. For example, 180 gives about 3.1416.
     ''' </summary>
     Public Function Radian(ByVal inAngle As Integer) As Double
-        Radian = 2.0 * 3.14157 / 360.0 * inAngle
+        Radian = 2.0 * Math.PI / 360.0 * inAngle
 
     End Function
 

@@ -99,7 +99,13 @@ Public Class GameTests
         Func = FUNC_TITLE
         Call Title()
         Assert.Equal(FUNC_TITLE, Func)
+        ' EStick2 reads single inputs of the same pad state: none is held yet.
+        For Each vKey As Integer In {DxLibDLL.DX.PAD_INPUT_UP, DxLibDLL.DX.PAD_INPUT_DOWN, DxLibDLL.DX.PAD_INPUT_LEFT, DxLibDLL.DX.PAD_INPUT_RIGHT,
+                                     DxLibDLL.DX.PAD_INPUT_1, DxLibDLL.DX.PAD_INPUT_2, DxLibDLL.DX.PAD_INPUT_3, DxLibDLL.DX.PAD_INPUT_10}
+            Assert.Equal(0, EStick2(4097, vKey))
+        Next
         SetKey(Keys.Space, True)
+        Assert.Equal(1, EStick2(4097, DxLibDLL.DX.KEY_INPUT_SPACE))
         Call Title()
         SetKey(Keys.Space, False)
         Assert.Equal(FUNC_PLAYINIT, Func)

@@ -46,7 +46,7 @@ Module HitCheckModule
         If KaModule.KaExists() Then
             If KakiModule.KakiExists() Then
                 If IsHit(KaModule.KaObj(), KakiModule.KakiObj()) Then
-                    Call SoundModule.PlaySE(0)
+                    Call SoundModule.PlaySE(SE_EAT)
                     Call ScoreModule.GainScore()
                     ' Erasing and creating together leaves exactly one fresh fruit at a random
                     ' spot after each catch.
@@ -74,7 +74,7 @@ Module HitCheckModule
                         cx = KaModule.KaX + KaModule.KaW / 2
                         cy = KaModule.KaY + KaModule.KaH / 2
 
-                        Call SoundModule.PlaySE(1)
+                        Call SoundModule.PlaySE(SE_CRASH)
 
                         Call perticle_PerticlesCreate(cx, cy, 100)
 

@@ -57,7 +57,7 @@ Module JoyPadModule
             End If
         Next i
 
-        If (mJP And 8192) <> 0 Then
+        If (mJP And DxLibDLL.DX.PAD_INPUT_10) <> 0 Then
             mRet.Start = 1
         Else
             mRet.Start = 0

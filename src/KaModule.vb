@@ -41,7 +41,7 @@ Module KaModule
                 cx = KaX() + KaW() / 2
                 cy = KaY() + KaH() / 2
 
-                Call SoundModule.PlaySE(1)
+                Call SoundModule.PlaySE(SE_CRASH)
 
                 Call perticle_PerticlesCreate(cx, cy, 100)
 

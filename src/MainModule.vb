@@ -37,7 +37,7 @@ Module MainModule
             End Select
 
             DxLibDLL.DX.ScreenFlip()
-        Loop While CheckQuit() <> 1
+        Loop While CheckQuit() <> DTRUE
 
         ' Reached from FUNC_QUIT or when CheckQuit returns DTRUE.
         DxLibDLL.DX.DxLib_End()
@@ -73,7 +73,7 @@ Module MainModule
         Call EDraw(SCREEN_X, SCREEN_Y, TitleHnd(), DFALSE)
         Call ScoreModule.DrawScore()
 
-        If (EStick1(4097) And 8192) <> 0 Then
+        If (EStick1(DxLibDLL.DX.DX_INPUT_KEY_PAD1) And DxLibDLL.DX.PAD_INPUT_10) <> 0 Then
             Func = FUNC_PLAYINIT
         End If
 

@@ -52,7 +52,7 @@ Public Class Perticle
         Dim vY As Integer = fY / 100
         Dim vColor As UInteger = DxLibDLL.DX.GetColor(fBright, fBright, fBright)
 
-        DxLibDLL.DX.DrawBox(vX, vY, vX + 5, vY + 5, vColor, 1)
+        DxLibDLL.DX.DrawBox(vX, vY, vX + 5, vY + 5, vColor, DTRUE)
 
     End Sub
 

@@ -13,7 +13,7 @@ Module BackGroundModule
     Sub DrawBack()
         ' Fills the play field from y=50 down; sprites are kept below this band and inside
         ' 640x480.
-        DxLibDLL.DX.DrawBox(0, 50, 640, 480, DxLibDLL.DX.GetColor(0, 255, 255), DTRUE)
+        DxLibDLL.DX.DrawBox(SCREEN_X, SCREEN_Y, SCREEN_W, 480, DxLibDLL.DX.GetColor(0, 255, 255), DTRUE)
 
     End Sub
 

@@ -32,9 +32,9 @@ Module KaModule
             ' Leaving the field, above y=50 or past 640x480, ends the run exactly like a hazard
             ' hit.
             If _
-            oKa.X < 0 Or
-            oKa.X + oKa.Width > 640 Or
-            oKa.Y < 50 Or
+            oKa.X < SCREEN_X Or
+            oKa.X + oKa.Width > SCREEN_W Or
+            oKa.Y < SCREEN_Y Or
             oKa.Y + oKa.Height > 480 Then
 
                 ' Centre is taken before EraseKa, because the accessors return -1 once Ka is gone.

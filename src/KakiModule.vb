@@ -7,8 +7,8 @@ Module KakiModule
         Dim sx, sy As Integer
 
         ' Leaves 32 pixels at the right and bottom, and starts y at 50, to stay in the field.
-        sx = ERnd(640 - 32)
-        sy = 50 + ERnd(480 - 50 - 32)
+        sx = ERnd(SCREEN_W - 32)
+        sy = SCREEN_Y + ERnd(480 - SCREEN_Y - 32)
 
         oKaki = New Kaki(sx, sy)
 

@@ -28,12 +28,12 @@ Public Class Perticle
         fX += fVX
         fY += fVY
 
-        If fX / 100 < 0 Or fX / 100 + 5 > 640 Then
+        If fX / 100 < SCREEN_X Or fX / 100 + 5 > SCREEN_W Then
             fErase = True
         End If
 
         ' The top limit of 50 keeps particles out of the score strip.
-        If fY / 100 < 50 Or fY / 100 + 5 > 480 Then
+        If fY / 100 < SCREEN_Y Or fY / 100 + 5 > 480 Then
             fErase = True
         End If
 

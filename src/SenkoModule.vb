@@ -18,7 +18,7 @@ Module SenkoModule
             ' Places the image in x 0..608 and y 50..448, so a 32-pixel image ends at 640 and 480
             ' at most.
             vX = ERnd(608)
-            vY = 50 + ERnd(430 - 32)
+            vY = SCREEN_Y + ERnd(SCREEN_H - 32)
             oSenko(vId) = New Senko(vX, vY)
         End If
 

@@ -24,25 +24,25 @@ Public Class Sprite
 
         fX += pVX
         fY += pVY
-        If fX < 0 Then
+        If fX < SCREEN_X Then
             If fHosei = 1 Then
-                fX = 0
+                fX = SCREEN_X
             Else
                 ' Out stays 1 once set, since nothing in this class clears it.
                 fOut = 1
             End If
         End If
         ' The right edge test uses the far side, so a 32-pixel-wide image stops at x = 608.
-        If fX + fW > 640 Then
+        If fX + fW > SCREEN_W Then
             If fHosei = 1 Then
-                fX = 640 - fW
+                fX = SCREEN_W - fW
             Else
                 fOut = 1
             End If
         End If
-        If fY < 50 Then
+        If fY < SCREEN_Y Then
             If fHosei = 1 Then
-                fY = 50
+                fY = SCREEN_Y
             Else
                 fOut = 1
             End If

@@ -17,7 +17,7 @@ Public Class Sprite
     Private fOut As Integer
 
     Public Sub Draw()
-        DX.DrawGraph(CInt(fX), CInt(fY), fHandle, DTRUE)
+        DX.DrawGraph(fX, fY, fHandle, DTRUE)
     End Sub
 
     Public Sub Move(ByVal pVX As Double, ByVal pVY As Double)

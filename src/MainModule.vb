@@ -90,7 +90,7 @@ Module MainModule
         Next
 
         Call resetScore()
-        Call PlayBGMLoop(BGM_TITLE)
+        Call PlayBGMLoop(BGM_MAIN)
     End Sub
 
     Public Sub GameMain()
@@ -107,7 +107,7 @@ Module MainModule
         ' Game over waits until no particle remains, so the last burst finishes fading before the
         ' screen changes.
         If KaExists() = False AndAlso perticle_AllClear() Then
-            Call StopBGM(BGM_TITLE)
+            Call StopBGM(BGM_MAIN)
             Call PlayBGMOne(BGM_GAMEOVER)
             Func = FUNC_GAMEOVER
             ' The game-over screen stays for 180 frames, then GameOver switches back to the title.

@@ -9,7 +9,7 @@ Module SoundModule
 
     Public Sub LoadBGM()
         ' Paths are relative to the working directory. A load that fails stores -1.
-        hndBGM(BGM_TITLE) = EMLoad("m\bgm.mp3")
+        hndBGM(BGM_MAIN) = EMLoad("m\bgm.mp3")
         hndBGM(BGM_GAMEOVER) = EMLoad("m\over.mp3")
     End Sub
 

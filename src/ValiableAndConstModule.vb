@@ -25,7 +25,7 @@ Module ValiableAndConstModule
     Public Const FUNC_CLEAR = 400
     Public Const FUNC_GAMEOVER = 500
     Public Const FUNC_QUIT = 600
-    Public Const BGM_TITLE = 0
+    Public Const BGM_MAIN = 0
     Public Const BGM_GAMEOVER = 1
     Public Const SE_EAT = 0
     Public Const SE_CRASH = 1

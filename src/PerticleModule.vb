@@ -100,12 +100,12 @@ Module PerticleModule
     ''' </summary>
     Public Function perticle_AllClear() As Boolean
 
-        Dim cnt As Boolean = False
+        Dim vFound As Boolean = False
         For i As Integer = 0 To PERTICLES_MAX
-            If perticle_Exists(i) Then cnt = True
+            If perticle_Exists(i) Then vFound = True
         Next
 
-        If cnt = False Then
+        If vFound = False Then
             Return True
         Else
             Return False
